@@ -27,7 +27,7 @@ Public Class HX_PGS_UPDATE
 
             End Try
         End If
-        全域變數.Target = "https://erp-updates.example/ERP/app/"
+        全域變數.Target = My.Settings.Target
         Me.Text = "UPDATE " + TF
         str1 = Application.StartupPath
         If System.IO.File.Exists(str1 + "\GF00UPDATE.txt") Then '如果更新大小

@@ -1,0 +1,18 @@
+Namespace My
+
+    ' The application framework's start: HX_PGS_UPDATE's default instance is the main form, and
+    ' the program ends when it closes.
+    Partial Friend Class MyApplication
+
+        Public Sub New()
+            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
+            Me.IsSingleInstance = False
+            Me.EnableVisualStyles = True
+            Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
+        End Sub
+
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.HX_PGS_UPDATE.HX_PGS_UPDATE
+        End Sub
+    End Class
+End Namespace
