@@ -50,8 +50,8 @@ Public Class UpdateTests
         Using updater As Process = StartUpdater()
             Assert.True(updater.WaitForExit(60000), "the updater did not finish")
         End Using
-        For Each file In Directory.GetFiles(Served, "*", SearchOption.AllDirectories)
-            Assert.True(IO.File.Exists(Install & file.Substring(Served.Length)), file)
+        For Each download In Directory.GetFiles(Served, "*", SearchOption.AllDirectories)
+            Assert.True(File.Exists(Install & download.Substring(Served.Length)), download)
         Next
         Assert.False(File.Exists(Path.Combine(Install, "HabitData.mdb")))
         Assert.False(File.Exists(Path.Combine(Install, "GF00UPDATE.txt")))
