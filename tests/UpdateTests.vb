@@ -76,7 +76,7 @@ Public Class UpdateTests
                 Assert.Equal("older", File.ReadAllText(Path.Combine(Install, "GARLATO-ERP-SYS.exe")))
                 Assert.True(File.Exists(Path.Combine(Install, "GF00UPDATE.txt")))
             Finally
-                updater.Kill()
+                If Not updater.HasExited Then updater.Kill()
                 main.Kill()
             End Try
         End Using
