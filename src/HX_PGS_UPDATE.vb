@@ -170,6 +170,7 @@ Public Class HX_PGS_UPDATE
         on1 = False
         Dim str1 As String
         str1 = Application.StartupPath
+        Try
 
         全域變數.Mods.進度()
         FS1 = "HabitData.mdb"
@@ -837,7 +838,7 @@ Public Class HX_PGS_UPDATE
                 OK1 = True
                 CheckBox1.Checked = True
             End If
-        ElseIf System.IO.File.Exists(str1 + "\" + FS1) Then
+        Else
             Dim myProcessesBefore() As Process = Process.GetProcesses()
             For Each myProcessBefore In myProcessesBefore
                 If "GARLATO-ERP-SYS".Equals(myProcessBefore.ProcessName) Then
@@ -855,6 +856,9 @@ Public Class HX_PGS_UPDATE
                 CheckBox1.Checked = True
             End If
         End If
+        Catch ex As WebException '下載失敗時下次再更新
+            主程式更新.Enabled = True
+        End Try
 
     End Sub
     Private Sub 刪除在下載_Tick(sender As Object, e As EventArgs) Handles 刪除在下載.Tick

@@ -2,8 +2,17 @@
 Public Class UpdateServer
     Implements IDisposable
 
-    Public ReadOnly Port As Integer = FreePort()
-    Private ReadOnly Server As Process = StartServer("python3", "-m http.server " & Port & " --bind 127.0.0.1 --directory """ & BuiltPath("UpdateServer") & """", Port)
+    Public ReadOnly Port As Integer
+    Private ReadOnly Server As Process
+
+    Public Sub New()
+        Me.New(FreePort())
+    End Sub
+
+    Friend Sub New(port As Integer)
+        Me.Port = port
+        Server = StartServer("python3", "-m http.server " & port & " --bind 127.0.0.1 --directory """ & BuiltPath("UpdateServer") & """", port)
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Server.Kill()
@@ -42,11 +51,13 @@ Public Class UpdateTests
     End Function
 
     <Theory>
-    <InlineData(Nothing)>
-    <InlineData("1")>
-    <InlineData("2")>
-    Public Sub UpdateFetchesWhatIsMissingReplacesTheMainProgramAndStartsIt(size As String)
+    <InlineData(Nothing, True)>
+    <InlineData("1", True)>
+    <InlineData("2", True)>
+    <InlineData("3", False)>
+    Public Sub UpdateFetchesWhatIsMissingReplacesTheMainProgramAndStartsIt(size As String, installed As Boolean)
         If size IsNot Nothing Then File.WriteAllText(Path.Combine(Install, "GF00UPDATE.txt"), size)
+        If Not installed Then File.Delete(Path.Combine(Install, "GARLATO-ERP-SYS.exe"))
         Using updater As Process = StartUpdater()
             Assert.True(updater.WaitForExit(60000), "the updater did not finish")
         End Using
@@ -62,6 +73,31 @@ Public Class UpdateTests
             Threading.Thread.Sleep(100)
         Next
         Assert.True(File.Exists(started), "the new main program was not started")
+    End Sub
+
+    <Fact>
+    Public Sub UpdaterOutlastsANetworkErrorAndFinishesOnceTheServerAnswers()
+        ' Every file is there but the older main program, the only download.
+        For Each download In Directory.GetFiles(Served, "*", SearchOption.AllDirectories)
+            Directory.CreateDirectory(Path.GetDirectoryName(Install & download.Substring(Served.Length)))
+            File.Copy(download, Install & download.Substring(Served.Length), True)
+        Next
+        File.WriteAllText(Path.Combine(Install, "GARLATO-ERP-SYS.exe"), "older")
+        ' Nothing answers on the port of Target yet: the download of the main program fails.
+        Dim port As Integer = FreePort()
+        Dim config As String = Path.Combine(Install, "HXPGSUPDATE.exe.config")
+        File.WriteAllText(config, Text.RegularExpressions.Regex.Replace(File.ReadAllText(config), "127\.0\.0\.1:\d+", "127.0.0.1:" & port))
+        Using updater As Process = StartUpdater()
+            Try
+                Assert.False(updater.WaitForExit(3000), "the updater ended on a network error")
+                Using server As New UpdateServer(port)
+                    Assert.True(updater.WaitForExit(30000), "the updater did not finish once the server answered")
+                End Using
+            Finally
+                If Not updater.HasExited Then updater.Kill()
+            End Try
+        End Using
+        Assert.Equal(File.ReadAllBytes(Path.Combine(Served, "GARLATO-ERP-SYS.exe")), File.ReadAllBytes(Path.Combine(Install, "GARLATO-ERP-SYS.exe")))
     End Sub
 
     <Fact>
