@@ -4,11 +4,13 @@ Imports System.Data.SqlClient
 Module SQL_連線狀態模組1
 
     Private ServerIP As String
+    Private ConnectTimeout As Integer                                               '連線逾時秒數
     Private BgWorker1 As New BackgroundWorker                                       '背景控制程序
     Private bConnect As Boolean                                                     '連線狀態變數
     '====================================================================================================================================================================================================================================================================
     Public Function ConnectTest1(ByVal varServerIP As String, Optional ByVal varTimeout As Decimal = 1.5) As Boolean
 
+        RemoveHandler BgWorker1.DoWork, AddressOf BgWorker1_DoWork
         AddHandler BgWorker1.DoWork, AddressOf BgWorker1_DoWork
         If (BgWorker1.CancellationPending = True) Then BgWorker1.CancelAsync()
         Try
@@ -16,6 +18,7 @@ Module SQL_連線狀態模組1
             If (varServerIP <> "") Then
                 ServerIP = varServerIP                                              '輸入參數連線字串為空白
                 If varTimeout <= 0 Then varTimeout = 1.5                            '輸入參數逾時設定小於等於0
+                ConnectTimeout = CInt(Math.Ceiling(varTimeout))                     '連線逾時取整秒
                 ' Polls every 100 ms. The default 1.5 gives Int(15) = 15 polls, about 1.5 s, and
                 ' 0.25 gives 2 polls. Values under 0.1 give zero polls and return False at once.
                 Dim lLoopTime As Integer = CInt(Int(varTimeout * 10))               '逾時重試次數
@@ -58,14 +61,13 @@ Module SQL_連線狀態模組1
         FTP_DB = "BRIRETO" & 資料庫編號.ToString("00") & "-ERP-SYS"
 
         With Connection2
-            .ConnectionString = "Data Source=" & ServerIP & ";Initial Catalog=" & FTP_DB & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=0"           '設定連線字串
+            .ConnectionString = "Data Source=" & ServerIP & ";Initial Catalog=" & FTP_DB & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=" & ConnectTimeout           '設定連線字串
             Try
                 .Open()                                                             '開啟連線
                 .Close()                                                            '關閉連線
+                bConnect = True                                                     '設定連線狀態為已連線
             Catch ex As Exception
 
-            Finally
-                bConnect = True                                                     '設定連線狀態為已連線
             End Try
         End With
     End Function

@@ -11,11 +11,11 @@ Module 全域變數
         ' The login is chosen from the first three characters of 登入人IP: "180" takes the second
         ' login, and any other prefix takes the first.
         If Left(登入人IP, 3) = "106" Then
-            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=0"
+            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=15"
         ElseIf Left(登入人IP, 3) = "180" Then
-            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_2;Max pool size = 200;Connection Timeout=0"
+            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_2;Max pool size = 200;Connection Timeout=15"
         Else
-            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=0"
+            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=15"
         End If
     End Sub
     Friend Sub SQL_連線字串_正式()
@@ -23,11 +23,11 @@ Module 全域變數
 
         ' Builds the same string as SQL_連線字串_測試, and ConString is replaced on every call.
         If Left(登入人IP, 3) = "106" Then
-            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=0"
+            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=15"
         ElseIf Left(登入人IP, 3) = "180" Then
-            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_2;Max pool size = 200;Connection Timeout=0"
+            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_2;Max pool size = 200;Connection Timeout=15"
         Else
-            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=0"
+            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=15"
         End If
     End Sub
 

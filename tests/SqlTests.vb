@@ -83,9 +83,14 @@ Public Class SqlTests
             Dim watch As Stopwatch = Stopwatch.StartNew()
             Assert.False(test("127.0.0.1," & CType(silent.LocalEndpoint, IPEndPoint).Port, 0.3D))
             Assert.InRange(watch.ElapsedMilliseconds, 250, 5000)
+            ' The attempt gives up by itself within the timeout rounded up to a second.
+            Threading.Thread.Sleep(1500)
+            Assert.False(worker.IsBusy, "the connection attempt still runs")
         Finally
             silent.Stop()
         End Try
+        ' A port that refuses: the attempt fails within the timeout and is no success.
+        Assert.False(test("127.0.0.1," & FreePort(), 2D))
     End Sub
 
     Private Sub ConnectToServer()
@@ -101,6 +106,11 @@ Public Class SqlTests
         da.Fill(table)
         Assert.Equal({"DawnCache", "pic", "locales"}, table.Rows.Cast(Of DataRow)().Select(Function(r) r("資料夾名稱")))
         Assert.Equal({"1", "2", "3"}, table.Rows.Cast(Of DataRow)().Select(Function(r) r("指定")))
+        ' A server that is down: the look-up fails within the connection timeout, it does not wait for ever.
+        全域變數.登入人IP = "127.0.0.1," & FreePort()
+        SQL_連線字串_正式()
+        Dim lookUp As Task = Task.Run(AddressOf SQL_FTP資料夾路徑分配)
+        Assert.IsType(Of SqlException)(Assert.Throws(Of AggregateException)(Function() lookUp.Wait(30000)).InnerException)
     End Sub
 
     <Fact>
