@@ -168,8 +168,6 @@ Public Class HX_PGS_UPDATE
     Private Sub 主程式更新_Tick(sender As Object, e As EventArgs) Handles 主程式更新.Tick
         Dim on1 As Boolean
         on1 = False
-        Dim str1 As String
-        str1 = Application.StartupPath
         Try
 
         全域變數.Mods.進度()
