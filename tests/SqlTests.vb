@@ -4,7 +4,7 @@ Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
 
-' Jobs 2 to 6: the server-line window, the connection strings, the connection tests and the FTP
+' The server-line window, the connection strings, the connection tests and the FTP
 ' look-ups, against the SQL Server stand-in.
 Public Class SqlServer
     Implements IDisposable

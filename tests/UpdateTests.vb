@@ -1,4 +1,4 @@
-' Job 1, the update: the built updater run as a user runs it, against the update server stand-in.
+' The update: the built updater run as a user runs it, against the update server stand-in.
 Public Class UpdateServer
     Implements IDisposable
 
