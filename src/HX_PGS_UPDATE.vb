@@ -864,38 +864,38 @@ Public Class HX_PGS_UPDATE
         OK2 = True
         CheckBox2.Checked = True
     End Sub
-    Private Sub Timer3_Tick(sender As Object, e As EventArgs) Handles 驗證存在1.Tick
+    Private Sub 驗證存在1_Tick(sender As Object, e As EventArgs) Handles 驗證存在1.Tick
         驗證存在1.Enabled = False
         OK3 = True
         CheckBox3.Checked = True
     End Sub
 
-    Private Sub Timer4_Tick(sender As Object, e As EventArgs) Handles 驗證存在2.Tick
+    Private Sub 驗證存在2_Tick(sender As Object, e As EventArgs) Handles 驗證存在2.Tick
         驗證存在2.Enabled = False
         OK4 = True
         CheckBox4.Checked = True
     End Sub
-    Private Sub Timer5_Tick(sender As Object, e As EventArgs) Handles 驗證存在3.Tick
+    Private Sub 驗證存在3_Tick(sender As Object, e As EventArgs) Handles 驗證存在3.Tick
         驗證存在3.Enabled = False
         OK5 = True
         CheckBox5.Checked = True
     End Sub
-    Private Sub Timer6_Tick(sender As Object, e As EventArgs) Handles 驗證存在4.Tick
+    Private Sub 驗證存在4_Tick(sender As Object, e As EventArgs) Handles 驗證存在4.Tick
         驗證存在4.Enabled = False
         OK6 = True
         CheckBox6.Checked = True
     End Sub
-    Private Sub Timer7_Tick(sender As Object, e As EventArgs) Handles 驗證存在5.Tick
+    Private Sub 驗證存在5_Tick(sender As Object, e As EventArgs) Handles 驗證存在5.Tick
         驗證存在5.Enabled = False
         OK7 = True
         CheckBox7.Checked = True
     End Sub
-    Private Sub Timer8_Tick(sender As Object, e As EventArgs) Handles 驗證存在6.Tick
+    Private Sub 驗證存在6_Tick(sender As Object, e As EventArgs) Handles 驗證存在6.Tick
         驗證存在6.Enabled = False
         OK8 = True
         CheckBox8.Checked = True
     End Sub
-    Private Sub Timer9_Tick(sender As Object, e As EventArgs) Handles 驗證存在7.Tick
+    Private Sub 驗證存在7_Tick(sender As Object, e As EventArgs) Handles 驗證存在7.Tick
         驗證存在7.Enabled = False
         OK9 = True
         CheckBox9.Checked = True
