@@ -9,17 +9,13 @@ Public Class HX_PGS_UPDATE
     Private OK1, OK2, OK3, OK4, OK5, OK6, OK7, OK8, OK9, OK10 As Boolean
     Private Str As String = Application.StartupPath
     Private TF, FS1 As String
-    Private 標 As String = 標
+    Private 標 As String
     Private Sub HX_PGS_UPDATE_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim save, str1 As String
-        Dim filename As String = Application.StartupPath
-        If Not System.IO.File.Exists(filename + "\GF00UPDATE.txt") Then
-            save = filename + "\GF00UPDATE.txt"
+        If Not System.IO.File.Exists(Str + "\GF00UPDATE.txt") Then
             Try
-                Using fs As New FileStream(save, FileMode.Append)
+                Using fs As New FileStream(Str + "\GF00UPDATE.txt", FileMode.Append)
                     Using sw As New StreamWriter(fs, System.Text.Encoding.Default)
-                        Dim content As String = "3"
-                        sw.WriteLine(content)
+                        sw.WriteLine("3")
                         sw.Flush()
                     End Using
                 End Using
@@ -29,11 +25,10 @@ Public Class HX_PGS_UPDATE
         End If
         全域變數.Target = My.Settings.Target
         Me.Text = "UPDATE " + TF
-        str1 = Application.StartupPath
-        If System.IO.File.Exists(str1 + "\GF00UPDATE.txt") Then '如果更新大小
+        If System.IO.File.Exists(Str + "\GF00UPDATE.txt") Then '如果更新大小
 
             Dim reader As StreamReader
-            reader = My.Computer.FileSystem.OpenTextFileReader(str1 + "\GF00UPDATE.txt", System.Text.Encoding.Default)
+            reader = My.Computer.FileSystem.OpenTextFileReader(Str + "\GF00UPDATE.txt", System.Text.Encoding.Default)
 
             Dim TXT As String = ""
             Dim line As String = reader.ReadLine
