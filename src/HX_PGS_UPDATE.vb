@@ -161,8 +161,8 @@ Public Class HX_PGS_UPDATE
     End Sub
 
     Private Sub 主程式更新_Tick(sender As Object, e As EventArgs) Handles 主程式更新.Tick
-        Dim on1 As Boolean
-        on1 = False
+        Dim 主程式執行中 As Boolean
+        主程式執行中 = False
         Try
 
         全域變數.Mods.進度()
@@ -817,11 +817,11 @@ Public Class HX_PGS_UPDATE
             Dim myProcessesBefore() As Process = Process.GetProcesses()
             For Each myProcessBefore In myProcessesBefore
                 If "GARLATO-ERP-SYS".Equals(myProcessBefore.ProcessName) Then
-                    on1 = True
+                    主程式執行中 = True
                 End If
             Next
 
-            If on1 = False Then
+            If 主程式執行中 = False Then
                 主程式更新.Enabled = False
                 全域變數.Mods.進度()
                 If System.IO.File.Exists(Str + "\" + FS1) Then '刪除
@@ -835,10 +835,10 @@ Public Class HX_PGS_UPDATE
             Dim myProcessesBefore() As Process = Process.GetProcesses()
             For Each myProcessBefore In myProcessesBefore
                 If "GARLATO-ERP-SYS".Equals(myProcessBefore.ProcessName) Then
-                    on1 = True
+                    主程式執行中 = True
                 End If
             Next
-            If on1 = False Then
+            If 主程式執行中 = False Then
                 主程式更新.Enabled = False
                 全域變數.Mods.進度()
                 If System.IO.File.Exists(Str + "\" + FS1) Then '刪除
