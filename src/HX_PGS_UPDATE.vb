@@ -851,6 +851,7 @@ Public Class HX_PGS_UPDATE
         End If
         Catch ex As WebException '下載失敗時下次再更新
             主程式更新.Enabled = True
+        Catch ex As InvalidOperationException '行程在查名前結束時下次再查
         End Try
 
     End Sub
