@@ -6,28 +6,28 @@ Module 全域變數
     Public Target1, Target, 登入人IP, Target2 As String
 
     Friend Sub SQL_連線字串_測試()
-        Dim SQL1 As String : SQL1 = "BRIRETO" & 資料庫編號.ToString("00") & "-ERP-SYS"
+        Dim FTP_DB As String : FTP_DB = "BRIRETO" & 資料庫編號.ToString("00") & "-ERP-SYS"
 
         ' The login is chosen from the first three characters of 登入人IP: "180" takes the second
         ' login, and any other prefix takes the first.
         If Left(登入人IP, 3) = "106" Then
-            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=15"
+            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & FTP_DB & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=15"
         ElseIf Left(登入人IP, 3) = "180" Then
-            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_2;Max pool size = 200;Connection Timeout=15"
+            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & FTP_DB & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_2;Max pool size = 200;Connection Timeout=15"
         Else
-            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=15"
+            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & FTP_DB & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=15"
         End If
     End Sub
     Friend Sub SQL_連線字串_正式()
-        Dim SQL1 As String : SQL1 = "BRIRETO" & 資料庫編號.ToString("00") & "-ERP-SYS"
+        Dim FTP_DB As String : FTP_DB = "BRIRETO" & 資料庫編號.ToString("00") & "-ERP-SYS"
 
         ' Builds the same string as SQL_連線字串_測試, and ConString is replaced on every call.
         If Left(登入人IP, 3) = "106" Then
-            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=15"
+            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & FTP_DB & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=15"
         ElseIf Left(登入人IP, 3) = "180" Then
-            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_2;Max pool size = 200;Connection Timeout=15"
+            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & FTP_DB & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_2;Max pool size = 200;Connection Timeout=15"
         Else
-            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & SQL1 & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=15"
+            ConString = "Data Source=" & 登入人IP & ";Initial Catalog=" & FTP_DB & ";Persist Security Info=True;User ID=YOUR_USER_ID;Password=YOUR_PASSWORD_1;Max pool size = 200;Connection Timeout=15"
         End If
     End Sub
 
