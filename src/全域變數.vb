@@ -39,12 +39,12 @@ Module 全域變數
         ''進度共用模組
 
         Friend Shared Sub 進度()
-            平均數 = CInt(10000 / 資料數)
+            平均數 = CInt(HX_PGS_UPDATE.ProgressBar1.Maximum / 資料數)
             最終數 = 最終數 + 平均數
             ' Rounding can overshoot: 資料數 = 6 adds 1667 six times, which is 10002, so the total is
             ' capped at 10000.
-            If 最終數 > 10000 Then
-                最終數 = 10000
+            If 最終數 > HX_PGS_UPDATE.ProgressBar1.Maximum Then
+                最終數 = HX_PGS_UPDATE.ProgressBar1.Maximum
             End If
             HX_PGS_UPDATE.ProgressBar1.Value = 最終數
         End Sub
