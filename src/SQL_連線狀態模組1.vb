@@ -53,7 +53,7 @@ Module SQL_連線狀態模組1
     ''' Opens and closes a throwaway connection to ServerIP. Exceptions from Open are swallowed
     ''' here.
     ''' </summary>
-    Private Function ConnectMSSQLServer() As Boolean
+    Private Sub ConnectMSSQLServer()
         Dim Connection2 As New SqlClient.SqlConnection                              '建立MSSQL連線變數
 
         Dim FTP_DB As String
@@ -70,6 +70,6 @@ Module SQL_連線狀態模組1
 
             End Try
         End With
-    End Function
+    End Sub
 
 End Module

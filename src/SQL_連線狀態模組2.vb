@@ -52,7 +52,7 @@ Module SQL_連線狀態模組2
     ''' <summary>
     ''' Same as the test in module 1 except for the login in the connection string.
     ''' </summary>
-    Private Function ConnectMSSQLServer() As Boolean
+    Private Sub ConnectMSSQLServer()
         Dim Connection2 As New SqlClient.SqlConnection                              '建立MSSQL連線變數
 
         Dim FTP_DB As String
@@ -69,6 +69,6 @@ Module SQL_連線狀態模組2
 
             End Try
         End With
-    End Function
+    End Sub
 
 End Module
