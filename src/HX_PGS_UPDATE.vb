@@ -813,41 +813,22 @@ Public Class HX_PGS_UPDATE
 
         全域變數.Mods.進度()
         FS1 = "GARLATO-ERP-SYS.exe"
-        If System.IO.File.Exists(My.Computer.FileSystem.SpecialDirectories.Desktop + "\" + FS1) Then '如果更新大小
-            Dim myProcessesBefore() As Process = Process.GetProcesses()
-            For Each myProcessBefore In myProcessesBefore
-                If "GARLATO-ERP-SYS".Equals(myProcessBefore.ProcessName) Then
-                    主程式執行中 = True
-                End If
-            Next
+        Dim myProcessesBefore() As Process = Process.GetProcesses()
+        For Each myProcessBefore In myProcessesBefore
+            If "GARLATO-ERP-SYS".Equals(myProcessBefore.ProcessName) Then
+                主程式執行中 = True
+            End If
+        Next
 
-            If 主程式執行中 = False Then
-                主程式更新.Enabled = False
-                全域變數.Mods.進度()
-                If System.IO.File.Exists(Str + "\" + FS1) Then '刪除
-                    System.IO.File.Delete(Str + "\" + FS1)
-                End If
-                My.Computer.Network.DownloadFile(全域變數.Target + FS1, Str + "\" + FS1)
-                OK1 = True
-                CheckBox1.Checked = True
+        If 主程式執行中 = False Then
+            主程式更新.Enabled = False
+            全域變數.Mods.進度()
+            If System.IO.File.Exists(Str + "\" + FS1) Then '刪除
+                System.IO.File.Delete(Str + "\" + FS1)
             End If
-        Else
-            Dim myProcessesBefore() As Process = Process.GetProcesses()
-            For Each myProcessBefore In myProcessesBefore
-                If "GARLATO-ERP-SYS".Equals(myProcessBefore.ProcessName) Then
-                    主程式執行中 = True
-                End If
-            Next
-            If 主程式執行中 = False Then
-                主程式更新.Enabled = False
-                全域變數.Mods.進度()
-                If System.IO.File.Exists(Str + "\" + FS1) Then '刪除
-                    System.IO.File.Delete(Str + "\" + FS1)
-                End If
-                My.Computer.Network.DownloadFile(全域變數.Target + FS1, Str + "\" + FS1)
-                OK1 = True
-                CheckBox1.Checked = True
-            End If
+            My.Computer.Network.DownloadFile(全域變數.Target + FS1, Str + "\" + FS1)
+            OK1 = True
+            CheckBox1.Checked = True
         End If
         Catch ex As WebException '下載失敗時下次再更新
             主程式更新.Enabled = True
